@@ -1,0 +1,28 @@
+using System;
+using System.Windows.Forms;
+
+class Module
+{
+    [STAThread]
+    public static unsafe int Main()
+    {
+        // Windows Forms needs the UI thread in a single-threaded apartment; WinMain sets it again
+        // before the form starts.
+        return WinMain(IntPtr.Zero, IntPtr.Zero, null, 1);
+    }
+
+    public static unsafe int WinMain(
+        IntPtr hInstance,
+        IntPtr hPrevInstance,
+        SByte* lpCmdLine,
+        Int32 nCmdShow
+    )
+    {
+        System.Threading.Thread.CurrentThread.ApartmentState = System.Threading.ApartmentState.STA;
+
+        // Blocks until the form closes, then returns 0.
+        Application.Run(new VC01.frm0311VC01());
+
+        return 0;
+    }
+}
