@@ -6,8 +6,8 @@ class Module
     [STAThread]
     public static unsafe int Main()
     {
-        // Windows Forms needs the UI thread in a single-threaded apartment; WinMain sets it again
-        // before the form starts.
+        // Windows Forms needs the UI thread in a single-threaded apartment; [STAThread] makes this
+        // thread one, and WinMain leaves it so (Mono refuses to set the state of a running thread).
         return WinMain(IntPtr.Zero, IntPtr.Zero, null, 1);
     }
 
@@ -18,8 +18,6 @@ class Module
         Int32 nCmdShow
     )
     {
-        System.Threading.Thread.CurrentThread.ApartmentState = System.Threading.ApartmentState.STA;
-
         // Blocks until the form closes, then returns 0.
         Application.Run(new VC01.frm0311VC01());
 
