@@ -24,6 +24,36 @@ namespace VC04
         }
 
         /// <summary>
+        /// Returns dblNum1 (strTerm) dblNum2 for the operators ＋ － × ÷ that frm0311VBVC lists. A number
+        /// that doesn't convert raises pevtError 1, any other operator (none chosen is "") raises
+        /// pevtError 2, and both return 0. ÷ by 0 gives Infinity or NaN, as doubles do.
+        /// </summary>
+        public double pdblCalc(string strNum1, string strNum2, string strTerm)
+        {
+            double dblNum1, dblNum2;
+            try
+            {
+                dblNum1 = Convert.ToDouble(strNum1);
+                dblNum2 = Convert.ToDouble(strNum2);
+            }
+            catch(Exception)
+            {
+                raise_pevtError(1, "数値を指定してください。");
+                return 0;
+            }
+            if(string.Compare(strTerm, "＋") == 0)
+                return dblNum1 + dblNum2;
+            if(string.Compare(strTerm, "－") == 0)
+                return dblNum1 - dblNum2;
+            if(string.Compare(strTerm, "×") == 0)
+                return dblNum1 * dblNum2;
+            if(string.Compare(strTerm, "÷") == 0)
+                return dblNum1 / dblNum2;
+            raise_pevtError(2, "演算子を選択してください。");
+            return 0;
+        }
+
+        /// <summary>
         /// Shares the instance lock with add and remove, so handlers run while it is held and other
         /// threads' subscription changes wait.
         /// </summary>
