@@ -135,7 +135,7 @@ namespace VC01
 
 		//=========================================================
 		/// <summary>
-		///   [ from0311VC01 Load 発生時の処理 ]
+		///   [ frm0311VC01 Load 発生時の処理 ]
 		///   ・フォームロード時の初期化
 		/// </summary>
 		private void frm0311VC01_Load(
