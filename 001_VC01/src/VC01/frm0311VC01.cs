@@ -236,10 +236,10 @@ namespace VC01
 			{
 				// Each number has its own try, so the warning moves focus to the field whose text
 				// failed to convert.
-				double num1 = ( double )Convert.ToDouble( txtNum1.Text );
+				double num1 = Convert.ToDouble( txtNum1.Text );
 				try
 				{
-					double num2 = ( double )System.Convert.ToDouble( txtNum2.Text );
+					double num2 = System.Convert.ToDouble( txtNum2.Text );
 					// These strings must match the items added in Load exactly; with DropDownList
 					// and nothing chosen, Text is empty and the last branch warns.
 					if( string.Compare( cboTerm.Text, "＋" ) == 0 )
