@@ -39,7 +39,7 @@ Public Class frm0311VBVC
     '--  機能説明        ：－注意イベントをキャンセルしたいときは aevtEventArgs.cancel を True にする
     '--  備考            ：－
     '--------------------------------------------------------------------------------
-    Private Sub frm0311VB01_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm0311VBVC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '--  cboTerm 初期化
         Me.cboTerm.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         ' Clearing before adding keeps the list from doubling if Load runs again. BeginUpdate and
