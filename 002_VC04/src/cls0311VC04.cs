@@ -1,5 +1,4 @@
 using System;
-using System.Collections.Generic;
 using System.Runtime.CompilerServices;
 using Microsoft.VisualC;
 
@@ -67,5 +66,5 @@ namespace VC04
             }
         }
 
-    };
+    }
 }
