@@ -57,7 +57,7 @@ namespace VC04
         /// threads' subscription changes wait.
         /// </summary>
         [MethodImpl(MethodImplOptions.Synchronized)]
-        protected void raise_pevtError(Int32 intError, string strError)
+        protected void raise_pevtError(int intError, string strError)
         {
             // Removing the last handler leaves null, so no subscribers means no call.
             if(this.errorHandler !=null) 
